@@ -9,6 +9,8 @@ Namespace Global.ModeloSimplificado
     Public Module Tools
         Private Const NULO As Single = 1.70141E+38F
         Private Const METROS_GRADO As Double = 111320
+        ' Metres: a lake cell's surface, ground plus a depth kept as Single, differs from its level by rounding.
+        Private Const REDONDEO As Double = 0.00001
         ' The 8 neighbours in D8 code order: E, SE, S, SW, W, NW, N, NE (N is row + 1).
         Private ReadOnly DX8 As Integer() = {1, 1, 0, -1, -1, -1, 0, 1}
         Private ReadOnly DY8 As Integer() = {0, -1, -1, -1, 0, 1, 1, 1}
@@ -200,7 +202,7 @@ Namespace Global.ModeloSimplificado
                     Next
                 Next
                 If c Is Nothing Then Exit Do
-                If sc < cresta Then
+                If sc < cresta - REDONDEO Then
                     If nivel > cresta Then
                         nivel = cresta
                         Dim guardado As Double = lago.Sum(Function(p) Math.Max(0, cresta - demwof.GetZ(p(0), p(1))) * Area(demwof, p(1), bolDegree))
