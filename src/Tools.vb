@@ -195,9 +195,11 @@ Namespace Global.ModeloSimplificado
                 For Each p In lago
                     For k = 0 To 7
                         Dim x As Integer = p(0) + DX8(k), y As Integer = p(1) + DY8(k)
-                        If Dentro(demwof, x, y) AndAlso uxx(x, y) = 0 AndAlso superficie(x, y) < sc Then
+                        If Not Dentro(demwof, x, y) OrElse uxx(x, y) <> 0 Then Continue For
+                        Dim s As Double = superficie(x, y)
+                        If s < sc Then
                             c = {x, y}
-                            sc = superficie(x, y)
+                            sc = s
                         End If
                     Next
                 Next

@@ -101,10 +101,10 @@ Namespace ERN.FileTypes
 
         Public Sub WriteToFile(path As String, version As VersionesGRNSoportadas)
             Dim inv As CultureInfo = CultureInfo.InvariantCulture
-            Dim valores As IEnumerable(Of Single) = Llenas()
+            Dim valores As List(Of Single) = Llenas().ToList()
             Dim zlo As Single = If(valores.Any(), valores.Min(), BLANK)
             Dim lineas As New List(Of String) From {"DSAA", Nx & " " & Ny, Xlo.ToString("R", inv) & " " & Xhi.ToString("R", inv),
-                Ylo.ToString("R", inv) & " " & Yhi.ToString("R", inv), zlo.ToString("R", inv) & " " & If(valores.Any(), Zhi, BLANK).ToString("R", inv)}
+                Ylo.ToString("R", inv) & " " & Yhi.ToString("R", inv), zlo.ToString("R", inv) & " " & If(valores.Any(), valores.Max(), BLANK).ToString("R", inv)}
             For fila = 1 To Ny
                 Dim y As Integer = fila
                 lineas.Add(String.Join(" ", Enumerable.Range(1, Nx).Select(Function(x) Math.Min(GetZ(x, y), BLANK).ToString("R", inv))))
