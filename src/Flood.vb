@@ -124,8 +124,8 @@ Public Class Flood
             sdfds = sdfds + 1
         Next
 
-        ' Yini is the elevation of the last path point. A pass ends the input once the filled
-        ' body's first point sits at this level with no outflow. An empty path throws here.
+        ' Yini is the elevation of the last path point, handed to SPILL. An empty path throws
+        ' here.
         Yini = PuntosUPDOWN(PuntosUPDOWN.Count - 1).z
 
         'Leo lista de ficheros de entrada
@@ -147,8 +147,9 @@ Public Class Flood
             LIST_IN.Add(line)
 
         Loop
+        objStreamReader_In.Close()
 
-        Dim objStreamWriter As StreamWriter = New StreamWriter(MODEPAT & "\" & arr_pahT_bCN(0) & "_HMAX.txt")
+        Using objStreamWriter As StreamWriter = New StreamWriter(MODEPAT & "\" & arr_pahT_bCN(0) & "_HMAX.txt")
         ' Tcrit depends only on terrain, roughness and the Yc choice, so it is computed once and
         ' shared by all inputs.
         Tcrit = ModeloSimplificado.Tools.TCRIT(DEMWOF, YcMAX, MAX_FLAG, bolDegree)
@@ -263,9 +264,9 @@ Public Class Flood
                                     ' and pass 12 gives 312, so the first digit always stays 3.
                                     WaterBody.SetZValue(uxy.x, uxy.y, "3" & ContIni.ToString)
                                 Next
-                                ' Stop when this body reaches the final level Yini and spills
-                                ' nowhere. Otherwise its outflow points seed the next pass.
-                                If (flooding2.WATERBODY(0).z = (Yini) And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
+                                ' Stop when this body was filled from the last path point and
+                                ' spills nowhere. Otherwise its outflow points seed the next pass.
+                                If (decout = PuntosUPDOWN.Count - 1 And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
                                     'SALVAR COTAS
                                     'LA SEPARACION VA ( , )
                                     DEMO0 = ModeloSimplificado.Tools.HM(DEMO0, HMAX, flooding2.WATERBODY)
@@ -360,7 +361,7 @@ Public Class Flood
                                                 WaterBody.SetZValue(uxf.x, uxf.y, "3" & ContIni.ToString)
 
                                             Next
-                                            If (flooding2.WATERBODY(0).z = (Yini) And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
+                                            If (decout = PuntosUPDOWN.Count - 1 And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
                                                 'SALVAR COTAS
                                                 'LA SEPARACION VA ( , )
                                                 DEMO0 = ModeloSimplificado.Tools.HM(DEMO0, HMAX, flooding2.WATERBODY)
@@ -436,7 +437,7 @@ Public Class Flood
                                                 WaterBody.SetZValue(uxf.x, uxf.y, "3" & ContIni.ToString)
 
                                             Next
-                                            If (flooding2.WATERBODY(0).z = (Yini) And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
+                                            If (decout = PuntosUPDOWN.Count - 1 And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
                                                 'SALVAR COTAS
                                                 'LA SEPARACION VA ( , )
 
@@ -511,7 +512,7 @@ Public Class Flood
                                                 WaterBody.SetZValue(uxf.x, uxf.y, "3" & ContIni.ToString)
 
                                             Next
-                                            If (flooding2.WATERBODY(0).z = (Yini) And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
+                                            If (decout = PuntosUPDOWN.Count - 1 And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
                                                 'SALVAR COTAS
                                                 'LA SEPARACION VA ( , )
                                                 DEMO0 = ModeloSimplificado.Tools.HM(DEMO0, HMAX, flooding2.WATERBODY)
@@ -550,7 +551,7 @@ Public Class Flood
             ' e.g. 1.23456 gives "1.235". The decimal separator follows the current culture.
             objStreamWriter.WriteLine(fsdsd)
         Next
-        objStreamWriter.Close()
+        End Using
         ' Shown once, after every input in the list has been processed and the log closed.
         MsgBox("Fin de Simulación", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Rapid Flood Spreading Model")
     End Sub
