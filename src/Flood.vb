@@ -10,11 +10,11 @@ Public Class Flood
     ''' </summary>
     Private Sub START_BTN_Click(sender As Object, e As EventArgs) Handles START_BTN.Click
         'Variables
-        Dim grn1, grn7, Mannings, fraccionIntegrada, Dem2D8, Tcrit As New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.subTipoDoubleSimple)
+        Dim DEM, Entrada, Mannings, fraccionIntegrada, Dem2D8, Tcrit As New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.subTipoDoubleSimple)
 
-        ' Both grids must be Surfer 7 ASCII. The working grids below take grn1's extent and cell
+        ' Both grids must be Surfer 7 ASCII. The working grids below take DEM's extent and cell
         ' count.
-        grn1.ReadGRNFromFile(DEM_TBX.Text, VersionesGRNSoportadas.Surfer7_ASCII)
+        DEM.ReadGRNFromFile(DEM_TBX.Text, VersionesGRNSoportadas.Surfer7_ASCII)
         Mannings.ReadGRNFromFile(MANNING_TBX.Text, VersionesGRNSoportadas.Surfer7_ASCII)
         'Factores de correcion de sim_id
         Dim Yini As Single = 0
@@ -75,14 +75,14 @@ Public Class Flood
         End If
 
         '' I.2.6. Inicializamos el grid de cuencas del WaterBody
-        Dim WaterBody, grn2 As ERN.FileTypes.ModGRN
-        WaterBody = New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.SubTipoShortInteger, grn1.Nx, grn1.Ny, grn1.Xlo, grn1.Xhi, grn1.Ylo, grn1.Yhi, 1.2E+27, -1.2E+27)
-        grn2 = New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.SubTipoShortInteger, grn1.Nx, grn1.Ny, grn1.Xlo, grn1.Xhi, grn1.Ylo, grn1.Yhi, 1.2E+27, -1.2E+27)
+        Dim WaterBody, PosicionUPDOWN As ERN.FileTypes.ModGRN
+        WaterBody = New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.SubTipoShortInteger, DEM.Nx, DEM.Ny, DEM.Xlo, DEM.Xhi, DEM.Ylo, DEM.Yhi, 1.2E+27, -1.2E+27)
+        PosicionUPDOWN = New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.SubTipoShortInteger, DEM.Nx, DEM.Ny, DEM.Xlo, DEM.Xhi, DEM.Ylo, DEM.Yhi, 1.2E+27, -1.2E+27)
         Dim DEMWOF As ERN.FileTypes.ModGRN
 
         ' Flat zones are removed before D8 is derived. All later steps use DEMWOF, not the raw
         ' DEM.
-        DEMWOF = ModeloSimplificado.Tools.REMOVEFLATZONE(grn1, CORR, bolDegree)
+        DEMWOF = ModeloSimplificado.Tools.REMOVEFLATZONE(DEM, CORR, bolDegree)
         Dem2D8 = ModeloSimplificado.Tools.DETERMINISTIC8(DEMWOF, bolDegree)
         ' The folder in SAVE_TBX must already exist, and these are the first files written to it.
         DEMWOF.WriteToFile(MODEPAT & "\DEMWOF.grd", VersionesGRNSoportadas.GOLDEN_GRAPHICS_SURFER)
@@ -98,8 +98,8 @@ Public Class Flood
 
                 Dim coordenadas As Crisis.Geometry.PointType
                 coordenadas = DEMWOF.GetCoordinates(xx, yy)
-                Dim Zd8 As Single = DEMWOF.GetZ(xx, yy)
-                If Zd8 >= 1.70141E+38F Then
+                Dim Zdemwof As Single = DEMWOF.GetZ(xx, yy)
+                If Zdemwof >= 1.70141E+38F Then
                     YcMAX = ModeloSimplificado.Tools.InsertaNulo(xx, yy, YcMAX)
                 Else
                     Dim YC0 As Single = Mannings.GetZValue(coordenadas, TipoInterpolacion.Negative)
@@ -116,12 +116,12 @@ Public Class Flood
         'OBTENGO CAMINO MINIMO ASCENDENTE AGUAS ABAJO (ruta mínimo valor)
 
         Dim PuntosUPDOWN As List(Of PointType) = ModeloSimplificado.Tools.UPDOWN(DEMWOF)
-        ' Store each cell's position on the UPDOWN path in grn2, 0 for the first point. Later
-        ' lookups of an outflow point's path index read it back from here.
-        Dim sdfds As Integer = 0
-        For Each tmp In PuntosUPDOWN
-            grn2.SetZValue(tmp.x, tmp.y, sdfds)
-            sdfds = sdfds + 1
+        ' Store each cell's position on the UPDOWN path in PosicionUPDOWN, 0 for the first point.
+        ' Later lookups of an outflow point's path index read it back from here.
+        Dim indice As Integer = 0
+        For Each punto In PuntosUPDOWN
+            PosicionUPDOWN.SetZValue(punto.x, punto.y, indice)
+            indice = indice + 1
         Next
 
         ' Yini is the elevation of the last path point, handed to SPILL. An empty path throws
@@ -134,8 +134,8 @@ Public Class Flood
 
         ' The log is named after the list file up to its first dot, e.g. "List_IN.txt" gives
         ' "List_IN_HMAX.txt". A name such as "list.v2.txt" is cut to "list".
-        Dim arr_path_bCN As String() = LISTRAIN_TBX.Text.Split("\")
-        Dim arr_pahT_bCN As String() = arr_path_bCN.Last.Split(".")
+        Dim arr_path_LIST As String() = LISTRAIN_TBX.Text.Split("\")
+        Dim arr_nombre_LIST As String() = arr_path_LIST.Last.Split(".")
 
         Dim LIST_IN As New List(Of String)
 
@@ -149,23 +149,23 @@ Public Class Flood
         Loop
         objStreamReader_In.Close()
 
-        Using objStreamWriter As StreamWriter = New StreamWriter(MODEPAT & "\" & arr_pahT_bCN(0) & "_HMAX.txt")
+        Using objStreamWriter As StreamWriter = New StreamWriter(MODEPAT & "\" & arr_nombre_LIST(0) & "_HMAX.txt")
         ' Tcrit depends only on terrain, roughness and the Yc choice, so it is computed once and
         ' shared by all inputs.
         Tcrit = ModeloSimplificado.Tools.TCRIT(DEMWOF, YcMAX, MAX_FLAG, bolDegree)
 
         For Each iPath As String In LIST_IN
             Dim arr_path As String() = iPath.Split("\")
-            Dim arr_pahT As String() = arr_path.Last.Split(".")
+            Dim arr_nombre As String() = arr_path.Last.Split(".")
 
             ' NOMFIch is the text after the last underscore of the file name without extension,
             ' e.g. "P_storm_A.grd" gives "A". It names this input's grids and keys its log line,
             ' so inputs with the same suffix share a key.
-            Dim arr_nombre_fecha As String() = arr_pahT(0).Split("_")
+            Dim arr_nombre_fecha As String() = arr_nombre(0).Split("_")
             Dim NOMFIch As String = arr_nombre_fecha.Last
 
-            ' grn7 is reused, so each read replaces the previous input.
-            grn7.ReadGRNFromFile(iPath, 0)
+            ' Entrada is reused, so each read replaces the previous input.
+            Entrada.ReadGRNFromFile(iPath, 0)
 
             Dim HMAX As New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.subTipoDoubleSimple, DEMWOF.Nx, DEMWOF.Ny, DEMWOF.Xlo, DEMWOF.Xhi, DEMWOF.Ylo, DEMWOF.Yhi, 1.2E+27, -1.2E+27)
             ' DEMO0 starts empty for each input, so depths from one input never carry into the
@@ -173,7 +173,7 @@ Public Class Flood
             Dim DEMO0 As New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.subTipoDoubleSimple, DEMWOF.Nx, DEMWOF.Ny, DEMWOF.Xlo, DEMWOF.Xhi, DEMWOF.Ylo, DEMWOF.Yhi, 1.2E+27, -1.2E+27)
 
 
-            HMAX = ModeloSimplificado.Tools.ExtraerH(grn7, DEMWOF, INPUTTYP, bolDegree)
+            HMAX = ModeloSimplificado.Tools.ExtraerH(Entrada, DEMWOF, INPUTTYP, bolDegree)
 
             ' An HMAX maximum of 0 means the input carries no water. It is skipped and gets no
             ' line in the log.
@@ -189,9 +189,9 @@ Public Class Flood
             Dim OUTB As New List(Of PointType)
             ' WaterBody is reset for every input because earlier inputs left their 3n stamps in
             ' it. Cells whose D8 value is 256 start as 2, all others as 0.
-            For yy = 1 To grn1.Ny
+            For yy = 1 To DEM.Ny
 
-                For xx = 1 To grn1.Nx
+                For xx = 1 To DEM.Nx
 
                     Dim ZD8 As Single = Dem2D8.GetZ(xx, yy)
 
@@ -215,22 +215,22 @@ Public Class Flood
                 Dim UXX(,) As Byte
                 ' ReDim bounds are inclusive, so UXX spans 0..Nx+1 by 0..Ny+1, a one-cell margin
                 ' around the 1-based grid. It is recreated empty on every pass.
-                ReDim UXX(grn1.Nx + 1, grn1.Ny + 1)
+                ReDim UXX(DEM.Nx + 1, DEM.Ny + 1)
 
                 ' CONDICIONES GENERALES (CONTINGENCIA)
                 If ContIni = 0 Then
                     'PUNTOS DEL CAMINO MINIMO ABITRARIOS
 
-                    For xyz = 0 To PuntosUPDOWN.Count
+                    For posicion = 0 To PuntosUPDOWN.Count
 
-                        Dim coord As PointType = PuntosUPDOWN(xyz)
+                        Dim coord As PointType = PuntosUPDOWN(posicion)
 
 
                         INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, coord.x, coord.y, bolDegree)
 
                         'Recorremos la totalidad del UPDOWN
                         'NUMERO MINIMO DECOUPLADOR(Fijo)
-                        If xyz = PuntosUPDOWN.Count - 1 And INSIDE = False Then
+                        If posicion = PuntosUPDOWN.Count - 1 And INSIDE = False Then
                             'PARADA DE CONTINGENCIA
                             DEMO0 = ModeloSimplificado.Tools.HMYC(WaterBody, Tcrit, DEMO0)
                             ModeloSimplificado.Tools.SAVEGRD(HMAX_FLAG, WL_FLAG, H_FLAG, DEMO0, HMAX, fraccionIntegrada, DEMWOF, flooding2, MODEPAT, NOMFIch, FAC_HMAX)
@@ -239,7 +239,7 @@ Public Class Flood
                         ElseIf INSIDE = True Then
                             'primer decoupling El punto j siempre es menor que el inicial por buscar el nin definitivo
 
-                            decout = xyz
+                            decout = posicion
                             DECOUP.Add(coord)
                             'FLOOD FILLING
                             DECOUP = ModeloSimplificado.Tools.SEEKFN(WaterBody, DEMWOF, DECOUP)
@@ -258,11 +258,11 @@ Public Class Flood
 
                             If Not IsNothing(flooding2.WATERBODY) And Not IsNothing(flooding2.EDGE) And Not IsNothing(flooding2.OUT) Then
                                 FLOODING.Add(flooding2)
-                                For Each uxy As PointType In flooding2.WATERBODY ' pinto el waterboy por ordenador la utilidad para merlo y que no sea infinita es de 3 y en comp pien
+                                For Each celda As PointType In flooding2.WATERBODY ' pinto el waterboy por ordenador la utilidad para merlo y que no sea infinita es de 3 y en comp pien
                                     ' Cells of each accepted water body are stamped with "3"
                                     ' followed by the pass number. For example, pass 0 gives 30
                                     ' and pass 12 gives 312, so the first digit always stays 3.
-                                    WaterBody.SetZValue(uxy.x, uxy.y, "3" & ContIni.ToString)
+                                    WaterBody.SetZValue(celda.x, celda.y, "3" & ContIni.ToString)
                                 Next
                                 ' Stop when this body was filled from the last path point and
                                 ' spills nowhere. Otherwise its outflow points seed the next pass.
@@ -302,19 +302,19 @@ Public Class Flood
 
                         If OUTB.Count > 0 Then
 
-                            ' grn2 holds each cell's index on the UPDOWN path, so this gives how
-                            ' far along the path the first outflow point lies. If that point lies
-                            ' before the last decoupling point (decout), the scan restarts at it.
-                            ' Otherwise the scan resumes at decout + 1.
-                            Dim ELorN As Integer = CType(grn2.GetZ(OUTB(0).x, OUTB(0).y), Integer)
-                            If ELorN < decout Then
-                                For xyz = ELorN To PuntosUPDOWN.Count - 1
+                            ' PosicionUPDOWN holds each cell's index on the UPDOWN path, so this
+                            ' gives how far along the path the first outflow point lies. If that
+                            ' point lies before the last decoupling point (decout), the scan
+                            ' restarts at it. Otherwise the scan resumes at decout + 1.
+                            Dim posicionOUT As Integer = CType(PosicionUPDOWN.GetZ(OUTB(0).x, OUTB(0).y), Integer)
+                            If posicionOUT < decout Then
+                                For posicion = posicionOUT To PuntosUPDOWN.Count - 1
 
-                                    Dim intXCoord As PointType = PuntosUPDOWN(xyz)
-                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, intXCoord.x, intXCoord.y, (bolDegree))
+                                    Dim coord As PointType = PuntosUPDOWN(posicion)
+                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, coord.x, coord.y, (bolDegree))
                                     'Recorremos la totalidad del UPDOWN
                                     'NUMERO MINIMO DECOUPLADOR(Fijo)
-                                    If xyz = PuntosUPDOWN.Count - 1 And INSIDE = False Then
+                                    If posicion = PuntosUPDOWN.Count - 1 And INSIDE = False Then
                                         'PARADA DE CONTINGENCIA
                                         DEMO0 = ModeloSimplificado.Tools.HMYC(WaterBody, Tcrit, DEMO0)
                                         ModeloSimplificado.Tools.SAVEGRD(HMAX_FLAG, WL_FLAG, H_FLAG, DEMO0, HMAX, fraccionIntegrada, DEMWOF, flooding2, MODEPAT, NOMFIch, FAC_HMAX)
@@ -322,9 +322,9 @@ Public Class Flood
                                     ElseIf INSIDE = True Then
                                         'primer decoupling El punto j siempre es menor que el inicial por buscar el nin definitivo
                                         'FOR LOS QUE YA HAN SIDO FLOODEDASD
-                                        decout = xyz
-                                        Dim upy As Integer = WaterBody.GetZ(intXCoord.x, intXCoord.y)
-                                        Dim flagSTR As String = upy.ToString
+                                        decout = posicion
+                                        Dim codigo As Integer = WaterBody.GetZ(coord.x, coord.y)
+                                        Dim flagSTR As String = codigo.ToString
                                         ' This method only writes codes 0, 2 and 3n, so a leading
                                         ' "4" comes from the Tools calls. Such a point is rebuilt
                                         ' from the recorded FLOODING list with WATERBODYRL instead
@@ -333,13 +333,13 @@ Public Class Flood
                                         If flagSTR(0) = "4" Then
                                             DECOUP.Clear()
 
-                                            DECOUP = ModeloSimplificado.Tools.WATERBODYRL(HMAX, WaterBody, DEMWOF, FLOODING, intXCoord, bolDegree)
+                                            DECOUP = ModeloSimplificado.Tools.WATERBODYRL(HMAX, WaterBody, DEMWOF, FLOODING, coord, bolDegree)
 
 
                                         Else
                                             DECOUP.Clear()
 
-                                            DECOUP.Add(intXCoord)
+                                            DECOUP.Add(coord)
                                             DECOUP = ModeloSimplificado.Tools.SEEKFN(WaterBody, DEMWOF, DECOUP)
 
                                         End If
@@ -357,8 +357,8 @@ Public Class Flood
 
                                         If Not IsNothing(flooding2.WATERBODY) And Not IsNothing(flooding2.EDGE) And Not IsNothing(flooding2.OUT) Then
                                             FLOODING.Add(flooding2)
-                                            For Each uxf As PointType In flooding2.WATERBODY ' pinto el waterboy por ordenador la utilidad para merlo y que no sea infinita es de 3 y en comp pien
-                                                WaterBody.SetZValue(uxf.x, uxf.y, "3" & ContIni.ToString)
+                                            For Each celda As PointType In flooding2.WATERBODY ' pinto el waterboy por ordenador la utilidad para merlo y que no sea infinita es de 3 y en comp pien
+                                                WaterBody.SetZValue(celda.x, celda.y, "3" & ContIni.ToString)
 
                                             Next
                                             If (decout = PuntosUPDOWN.Count - 1 And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
@@ -384,17 +384,17 @@ Public Class Flood
 
                                 Next
 
-                            ElseIf ELorN >= decout Then
+                            ElseIf posicionOUT >= decout Then
                                 Dim incrCF As Integer = decout + 1
 
 
-                                For xyz = incrCF To PuntosUPDOWN.Count - 1
+                                For posicion = incrCF To PuntosUPDOWN.Count - 1
 
-                                    Dim intXCoord As PointType = PuntosUPDOWN(xyz)
-                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, intXCoord.x, intXCoord.y, (bolDegree))
+                                    Dim coord As PointType = PuntosUPDOWN(posicion)
+                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, coord.x, coord.y, (bolDegree))
                                     'Recorremos la totalidad del UPDOWN
                                     'NUMERO MINIMO DECOUPLADOR(Fijo)
-                                    If xyz = PuntosUPDOWN.Count - 1 And INSIDE = False Then
+                                    If posicion = PuntosUPDOWN.Count - 1 And INSIDE = False Then
                                         'PARADA DE CONTINGENCIA
                                         DEMO0 = ModeloSimplificado.Tools.HMYC(WaterBody, Tcrit, DEMO0)
                                         ModeloSimplificado.Tools.SAVEGRD(HMAX_FLAG, WL_FLAG, H_FLAG, DEMO0, HMAX, fraccionIntegrada, DEMWOF, flooding2, MODEPAT, NOMFIch, FAC_HMAX)
@@ -402,20 +402,20 @@ Public Class Flood
                                     ElseIf INSIDE = True Then
                                         'primer decoupling El punto j siempre es menor que el inicial por buscar el nin definitivo
                                         'FOR LOS QUE YA HAN SIDO FLOODEDASD
-                                        decout = xyz
+                                        decout = posicion
                                         'FLAG DE LO QUE ES Z
-                                        Dim upy As Integer = WaterBody.GetZ(intXCoord.x, intXCoord.y)
-                                        Dim flagSTR As String = upy.ToString
+                                        Dim codigo As Integer = WaterBody.GetZ(coord.x, coord.y)
+                                        Dim flagSTR As String = codigo.ToString
                                         If flagSTR(0) = "4" Then
                                             DECOUP.Clear()
 
-                                            DECOUP = ModeloSimplificado.Tools.WATERBODYRL(HMAX, WaterBody, DEMWOF, FLOODING, intXCoord, bolDegree)
+                                            DECOUP = ModeloSimplificado.Tools.WATERBODYRL(HMAX, WaterBody, DEMWOF, FLOODING, coord, bolDegree)
 
 
                                         Else
                                             DECOUP.Clear()
 
-                                            DECOUP.Add(intXCoord)
+                                            DECOUP.Add(coord)
                                             DECOUP = ModeloSimplificado.Tools.SEEKFN(WaterBody, DEMWOF, DECOUP)
 
                                         End If
@@ -433,8 +433,8 @@ Public Class Flood
 
                                         If Not IsNothing(flooding2.WATERBODY) And Not IsNothing(flooding2.EDGE) And Not IsNothing(flooding2.OUT) Then
                                             FLOODING.Add(flooding2)
-                                            For Each uxf As PointType In flooding2.WATERBODY ' pinto el waterboy por ordenador la utilidad para merlo y que no sea infinita es de 3 y en comp pien
-                                                WaterBody.SetZValue(uxf.x, uxf.y, "3" & ContIni.ToString)
+                                            For Each celda As PointType In flooding2.WATERBODY ' pinto el waterboy por ordenador la utilidad para merlo y que no sea infinita es de 3 y en comp pien
+                                                WaterBody.SetZValue(celda.x, celda.y, "3" & ContIni.ToString)
 
                                             Next
                                             If (decout = PuntosUPDOWN.Count - 1 And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
@@ -464,14 +464,14 @@ Public Class Flood
                         Else
                             If OUTB.Count = 0 Then
                                 Dim incrND As Integer = decout + 1
-                                For xyz = incrND To PuntosUPDOWN.Count - 1
+                                For posicion = incrND To PuntosUPDOWN.Count - 1
 
-                                    Dim intXCoord As PointType = PuntosUPDOWN(xyz)
-                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, intXCoord.x, intXCoord.y, (bolDegree))
+                                    Dim coord As PointType = PuntosUPDOWN(posicion)
+                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, coord.x, coord.y, (bolDegree))
 
                                     'Recorremos la totalidad del UPDOWN
                                     'NUMERO MINIMO DECOUPLADOR(Fijo)
-                                    If xyz = PuntosUPDOWN.Count - 1 And INSIDE = False Then
+                                    If posicion = PuntosUPDOWN.Count - 1 And INSIDE = False Then
                                         'PARADA DE CONTINGENCIA
                                         DEMO0 = ModeloSimplificado.Tools.HMYC(WaterBody, Tcrit, DEMO0)
                                         ModeloSimplificado.Tools.SAVEGRD(HMAX_FLAG, WL_FLAG, H_FLAG, DEMO0, HMAX, fraccionIntegrada, DEMWOF, flooding2, MODEPAT, NOMFIch, FAC_HMAX)
@@ -479,19 +479,19 @@ Public Class Flood
                                     ElseIf INSIDE = True Then
                                         'primer decoupling El punto j siempre es menor que el inicial por buscar el nin definitivo
 
-                                        decout = xyz
-                                        Dim upx As Integer = WaterBody.GetZ(intXCoord.x, intXCoord.y)
+                                        decout = posicion
+                                        Dim codigo As Integer = WaterBody.GetZ(coord.x, coord.y)
 
-                                        Dim flagSTR As String = upx.ToString
+                                        Dim flagSTR As String = codigo.ToString
                                         If flagSTR(0) = "4" Then
                                             DECOUP.Clear()
 
-                                            DECOUP = ModeloSimplificado.Tools.WATERBODYRL(HMAX, WaterBody, DEMWOF, FLOODING, intXCoord, bolDegree)
+                                            DECOUP = ModeloSimplificado.Tools.WATERBODYRL(HMAX, WaterBody, DEMWOF, FLOODING, coord, bolDegree)
 
                                         Else
                                             DECOUP.Clear()
 
-                                            DECOUP.Add(intXCoord)
+                                            DECOUP.Add(coord)
                                             DECOUP = ModeloSimplificado.Tools.SEEKFN(WaterBody, DEMWOF, DECOUP)
 
                                         End If
@@ -508,8 +508,8 @@ Public Class Flood
                                         End If
                                         If Not IsNothing(flooding2.WATERBODY) And Not IsNothing(flooding2.EDGE) And Not IsNothing(flooding2.OUT) Then
                                             FLOODING.Add(flooding2)
-                                            For Each uxf As PointType In flooding2.WATERBODY ' pinto el waterboy por ordenador la utilidad para merlo y que no sea infinita es de 3 y en comp pien
-                                                WaterBody.SetZValue(uxf.x, uxf.y, "3" & ContIni.ToString)
+                                            For Each celda As PointType In flooding2.WATERBODY ' pinto el waterboy por ordenador la utilidad para merlo y que no sea infinita es de 3 y en comp pien
+                                                WaterBody.SetZValue(celda.x, celda.y, "3" & ContIni.ToString)
 
                                             Next
                                             If (decout = PuntosUPDOWN.Count - 1 And flooding2.OUT.Count = 0) Or (IsNothing(flooding2) = True) Then
