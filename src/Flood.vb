@@ -10,7 +10,8 @@ Public Class Flood
     ''' </summary>
     Private Sub START_BTN_Click(sender As Object, e As EventArgs) Handles START_BTN.Click
         'Variables
-        Dim DEM, Entrada, Mannings, fraccionIntegrada, Dem2D8, Tcrit As New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.subTipoDoubleSimple)
+        Dim DEM, Entrada, Mannings, fraccionIntegrada As New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.subTipoDoubleSimple)
+        Dim Dem2D8, Tcrit As ERN.FileTypes.ModGRN
 
         ' Both grids must be Surfer 7 ASCII. The working grids below take DEM's extent and cell
         ' count.
@@ -167,7 +168,7 @@ Public Class Flood
             ' Entrada is reused, so each read replaces the previous input.
             Entrada.ReadGRNFromFile(iPath, 0)
 
-            Dim HMAX As New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.subTipoDoubleSimple, DEMWOF.Nx, DEMWOF.Ny, DEMWOF.Xlo, DEMWOF.Xhi, DEMWOF.Ylo, DEMWOF.Yhi, 1.2E+27, -1.2E+27)
+            Dim HMAX As ERN.FileTypes.ModGRN
             ' DEMO0 starts empty for each input, so depths from one input never carry into the
             ' next.
             Dim DEMO0 As New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.subTipoDoubleSimple, DEMWOF.Nx, DEMWOF.Ny, DEMWOF.Xlo, DEMWOF.Xhi, DEMWOF.Ylo, DEMWOF.Yhi, 1.2E+27, -1.2E+27)
@@ -306,12 +307,12 @@ Public Class Flood
                             ' gives how far along the path the first outflow point lies. If that
                             ' point lies before the last decoupling point (decout), the scan
                             ' restarts at it. Otherwise the scan resumes at decout + 1.
-                            Dim posicionOUT As Integer = CType(PosicionUPDOWN.GetZ(OUTB(0).x, OUTB(0).y), Integer)
+                            Dim posicionOUT As Integer = PosicionUPDOWN.GetZ(OUTB(0).x, OUTB(0).y)
                             If posicionOUT < decout Then
                                 For posicion = posicionOUT To PuntosUPDOWN.Count - 1
 
                                     Dim coord As PointType = PuntosUPDOWN(posicion)
-                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, coord.x, coord.y, (bolDegree))
+                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, coord.x, coord.y, bolDegree)
                                     'Recorremos la totalidad del UPDOWN
                                     'NUMERO MINIMO DECOUPLADOR(Fijo)
                                     If posicion = PuntosUPDOWN.Count - 1 And INSIDE = False Then
@@ -385,13 +386,12 @@ Public Class Flood
                                 Next
 
                             ElseIf posicionOUT >= decout Then
-                                Dim incrCF As Integer = decout + 1
 
 
-                                For posicion = incrCF To PuntosUPDOWN.Count - 1
+                                For posicion = decout + 1 To PuntosUPDOWN.Count - 1
 
                                     Dim coord As PointType = PuntosUPDOWN(posicion)
-                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, coord.x, coord.y, (bolDegree))
+                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, coord.x, coord.y, bolDegree)
                                     'Recorremos la totalidad del UPDOWN
                                     'NUMERO MINIMO DECOUPLADOR(Fijo)
                                     If posicion = PuntosUPDOWN.Count - 1 And INSIDE = False Then
@@ -463,11 +463,10 @@ Public Class Flood
                         'Condiciones para decoupling no predefinido
                         Else
                             If OUTB.Count = 0 Then
-                                Dim incrND As Integer = decout + 1
-                                For posicion = incrND To PuntosUPDOWN.Count - 1
+                                For posicion = decout + 1 To PuntosUPDOWN.Count - 1
 
                                     Dim coord As PointType = PuntosUPDOWN(posicion)
-                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, coord.x, coord.y, (bolDegree))
+                                    INSIDE = ModeloSimplificado.Tools.ACUPTODOW(WaterBody, HMAX, DEMO0, DEMWOF, YcMAX, coord.x, coord.y, bolDegree)
 
                                     'Recorremos la totalidad del UPDOWN
                                     'NUMERO MINIMO DECOUPLADOR(Fijo)
@@ -545,11 +544,9 @@ Public Class Flood
 
             'SALVAR ARCHIVOS
 
-            Dim fsdsd As String = NOMFIch & "," & Format(DEMO0.Zhi, "##0.000")
-
             ' The log line is the NOMFIch key, a comma, then DEMO0's maximum with three decimals,
             ' e.g. 1.23456 gives "1.235". The decimal separator follows the current culture.
-            objStreamWriter.WriteLine(fsdsd)
+            objStreamWriter.WriteLine(NOMFIch & "," & Format(DEMO0.Zhi, "##0.000"))
         Next
         End Using
         ' Shown once, after every input in the list has been processed and the log closed.
