@@ -75,7 +75,7 @@ Public Class Flood
             MAX_FLAG = 3
         End If
 
-        '' I.2.6. Inicializamos el grid de cuencas del WaterBody
+        ' Inicializamos el grid de cuencas del WaterBody
         Dim WaterBody, PosicionUPDOWN As ERN.FileTypes.ModGRN
         WaterBody = New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.SubTipoShortInteger, DEM.Nx, DEM.Ny, DEM.Xlo, DEM.Xhi, DEM.Ylo, DEM.Yhi, 1.2E+27, -1.2E+27)
         PosicionUPDOWN = New ERN.FileTypes.ModGRN(Enumeraciones.TipoVariable.SubTipoShortInteger, DEM.Nx, DEM.Ny, DEM.Xlo, DEM.Xhi, DEM.Ylo, DEM.Yhi, 1.2E+27, -1.2E+27)
@@ -100,11 +100,11 @@ Public Class Flood
                 Dim coordenadas As Crisis.Geometry.PointType
                 coordenadas = DEMWOF.GetCoordinates(xx, yy)
                 Dim Zdemwof As Single = DEMWOF.GetZ(xx, yy)
-                If Zdemwof >= 1.70141E+38F Then
+                If Zdemwof >= ModeloSimplificado.Tools.NULO Then
                     YcMAX = ModeloSimplificado.Tools.InsertaNulo(xx, yy, YcMAX)
                 Else
                     Dim YC0 As Single = Mannings.GetZValue(coordenadas, TipoInterpolacion.Negative)
-                    If YC0 >= 1.70141E+38F Then 'Element nodata
+                    If YC0 >= ModeloSimplificado.Tools.NULO Then 'Element nodata
                         YcMAX = ModeloSimplificado.Tools.InsertaNulo(xx, yy, YcMAX)
                     Else
                         YcMAX.SetZValue(xx, yy, YC0)

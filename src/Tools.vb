@@ -7,7 +7,7 @@ Namespace Global.ModeloSimplificado
     ''' passes no water. With bolDegree the grid's x and y are degrees.
     ''' </summary>
     Public Module Tools
-        Private Const NULO As Single = 1.70141E+38F
+        Friend Const NULO As Single = 1.70141E+38F
         Private Const METROS_GRADO As Double = 111320
         ' Metres: a lake cell's surface, ground plus a depth kept as Single, differs from its level by rounding.
         Private Const REDONDEO As Double = 0.00001
