@@ -166,7 +166,7 @@ Public Class Flood
             Dim NOMFIch As String = arr_nombre_fecha.Last
 
             ' Entrada is reused, so each read replaces the previous input.
-            Entrada.ReadGRNFromFile(iPath, 0)
+            Entrada.ReadGRNFromFile(iPath, VersionesGRNSoportadas.GOLDEN_GRAPHICS_SURFER)
 
             Dim HMAX As ERN.FileTypes.ModGRN
             ' DEMO0 starts empty for each input, so depths from one input never carry into the
